@@ -106,4 +106,50 @@ namespace OSMonitor20 {
     /// </summary>
     [ComVisible(false)]
     public delegate void __OSManager_StartupEventHandler();
+
+    /// <summary>
+    /// __OSManager_TaskErrorEventHandler Delegate
+    /// </summary>
+    [ComVisible(false)]
+    public delegate void __OSManager_TaskErrorEventHandler([MarshalAs(UnmanagedType.BStr)] [Out()] [In()] ref string Message);
+
+    /// <summary>
+    /// __OSManager_ShutDownEventHandler Delegate
+    /// </summary>
+    [ComVisible(false)]
+    public delegate void __OSManager_ShutDownEventHandler([MarshalAs(UnmanagedType.BStr)] [Out()] [In()] ref string Message);
+
+    /// <summary>
+    /// __OSManager_TablePopulateEventHandler Delegate
+    /// </summary>
+    [ComVisible(false)]
+    public delegate void __OSManager_TablePopulateEventHandler([MarshalAs(UnmanagedType.BStr)] [Out()] [In()] ref string Message, [Out()] [In()] ref bool bCancelRet);
+
+    /// <summary>
+    /// __OSManager_Event Interface: the events of __OSManager as .NET events. The runtime hands
+    /// their handlers to __OSManager_EventProvider, which advises a sink for each.
+    /// </summary>
+    [ComEventInterface(typeof(__OSManager), typeof(__OSManager_EventProvider))]
+    [TypeLibType(((short)(16)))]
+    [ComVisible(false)]
+    public interface __OSManager_Event {
+
+        event __OSManager_TaskCompleteEventHandler TaskComplete;
+
+        event __OSManager_TaskErrorEventHandler TaskError;
+
+        event __OSManager_ShutDownEventHandler ShutDown;
+
+        event __OSManager_StartupEventHandler Startup;
+
+        event __OSManager_PausedEventHandler Paused;
+
+        event __OSManager_ResumedEventHandler Resumed;
+
+        event __OSManager_RecordProcessedEventHandler RecordProcessed;
+
+        event __OSManager_TablePopulateEventHandler TablePopulate;
+
+        event __OSManager_StatusUpdateEventHandler StatusUpdate;
+    }
 }

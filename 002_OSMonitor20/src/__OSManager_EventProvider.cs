@@ -106,7 +106,10 @@ namespace OSMonitor20
 					// null so the next add runs Init again.
 					if (count <= 1)
 					{
-						Marshal.ReleaseComObject((object)m_ConnectionPoint);
+						if (Marshal.IsComObject(m_ConnectionPoint))
+						{
+							Marshal.ReleaseComObject((object)m_ConnectionPoint);
+						}
 						m_ConnectionPoint = null;
 						m_aEventSinkHelpers = null;
 					}
@@ -170,7 +173,10 @@ namespace OSMonitor20
 					m_ConnectionPoint.Unadvise(__OSManager_SinkHelper.m_dwCookie);
 					if (count <= 1)
 					{
-						Marshal.ReleaseComObject((object)m_ConnectionPoint);
+						if (Marshal.IsComObject(m_ConnectionPoint))
+						{
+							Marshal.ReleaseComObject((object)m_ConnectionPoint);
+						}
 						m_ConnectionPoint = null;
 						m_aEventSinkHelpers = null;
 					}
@@ -232,7 +238,10 @@ namespace OSMonitor20
 					m_ConnectionPoint.Unadvise(__OSManager_SinkHelper.m_dwCookie);
 					if (count <= 1)
 					{
-						Marshal.ReleaseComObject((object)m_ConnectionPoint);
+						if (Marshal.IsComObject(m_ConnectionPoint))
+						{
+							Marshal.ReleaseComObject((object)m_ConnectionPoint);
+						}
 						m_ConnectionPoint = null;
 						m_aEventSinkHelpers = null;
 					}
@@ -294,7 +303,10 @@ namespace OSMonitor20
 					m_ConnectionPoint.Unadvise(__OSManager_SinkHelper.m_dwCookie);
 					if (count <= 1)
 					{
-						Marshal.ReleaseComObject((object)m_ConnectionPoint);
+						if (Marshal.IsComObject(m_ConnectionPoint))
+						{
+							Marshal.ReleaseComObject((object)m_ConnectionPoint);
+						}
 						m_ConnectionPoint = null;
 						m_aEventSinkHelpers = null;
 					}
@@ -356,7 +368,10 @@ namespace OSMonitor20
 					m_ConnectionPoint.Unadvise(__OSManager_SinkHelper.m_dwCookie);
 					if (count <= 1)
 					{
-						Marshal.ReleaseComObject((object)m_ConnectionPoint);
+						if (Marshal.IsComObject(m_ConnectionPoint))
+						{
+							Marshal.ReleaseComObject((object)m_ConnectionPoint);
+						}
 						m_ConnectionPoint = null;
 						m_aEventSinkHelpers = null;
 					}
@@ -418,7 +433,10 @@ namespace OSMonitor20
 					m_ConnectionPoint.Unadvise(__OSManager_SinkHelper.m_dwCookie);
 					if (count <= 1)
 					{
-						Marshal.ReleaseComObject((object)m_ConnectionPoint);
+						if (Marshal.IsComObject(m_ConnectionPoint))
+						{
+							Marshal.ReleaseComObject((object)m_ConnectionPoint);
+						}
 						m_ConnectionPoint = null;
 						m_aEventSinkHelpers = null;
 					}
@@ -480,7 +498,10 @@ namespace OSMonitor20
 					m_ConnectionPoint.Unadvise(__OSManager_SinkHelper.m_dwCookie);
 					if (count <= 1)
 					{
-						Marshal.ReleaseComObject((object)m_ConnectionPoint);
+						if (Marshal.IsComObject(m_ConnectionPoint))
+						{
+							Marshal.ReleaseComObject((object)m_ConnectionPoint);
+						}
 						m_ConnectionPoint = null;
 						m_aEventSinkHelpers = null;
 					}
@@ -542,7 +563,10 @@ namespace OSMonitor20
 					m_ConnectionPoint.Unadvise(__OSManager_SinkHelper.m_dwCookie);
 					if (count <= 1)
 					{
-						Marshal.ReleaseComObject((object)m_ConnectionPoint);
+						if (Marshal.IsComObject(m_ConnectionPoint))
+						{
+							Marshal.ReleaseComObject((object)m_ConnectionPoint);
+						}
 						m_ConnectionPoint = null;
 						m_aEventSinkHelpers = null;
 					}
@@ -604,7 +628,10 @@ namespace OSMonitor20
 					m_ConnectionPoint.Unadvise(__OSManager_SinkHelper.m_dwCookie);
 					if (count <= 1)
 					{
-						Marshal.ReleaseComObject((object)m_ConnectionPoint);
+						if (Marshal.IsComObject(m_ConnectionPoint))
+						{
+							Marshal.ReleaseComObject((object)m_ConnectionPoint);
+						}
 						m_ConnectionPoint = null;
 						m_aEventSinkHelpers = null;
 					}

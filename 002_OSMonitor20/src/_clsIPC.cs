@@ -154,4 +154,13 @@ namespace OSMonitor20 {
         [DispId(1610809359)]
         public virtual extern string QueryName();
     }
+    
+    /// <summary>
+    /// clsIPC Class
+    /// </summary>
+    [Guid("5E0CBA3C-DD3C-4900-8C2E-5BDA784573C7")]
+    [CoClass(typeof(clsIPCClass))]
+    [ComImport()]
+    public interface clsIPC : _clsIPC {
+    }
 }
