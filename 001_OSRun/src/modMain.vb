@@ -59,6 +59,8 @@ Module modMain
                      Loop
 
                   Case Else
+                     Console.WriteLine("Error: Service state unknown")
+                     Environment.Exit(ERC_NO_ARGS)
                      Exit Do
 
                End Select

@@ -88,6 +88,10 @@ Public Class OSRunTests
       Assert.Equal(OSMonitor20.OSMgrStateEnum.osStatePaused, oMgr.State)
 
       Assert.Equal("Service paused" & vbLf, Run("/PAUSE").Output)
+
+      ' A state the switch doesn't know is refused, not run as a task.
+      File.WriteAllText(Path.Combine(Path.GetTempPath(), "OSMonitor20.state"), "4 0 0 0")
+      Assert.Equal("Error: Service state unknown" & vbLf, Run("/PAUSE").Output)
    End Sub
 
    <Fact>
