@@ -14,7 +14,7 @@ Module modMain
 
       Dim iCtr As Integer
       Dim oMgr As New OSMonitor20.OSManager
-      Dim sCmd As String, sCmdID As String = ""
+      Dim sCmd As String, sMessage As String = ""
 
 
 
@@ -88,10 +88,10 @@ Module modMain
       sCmd = Command()
       Try
          Console.WriteLine("Running task: " & sCmd)
-         ' A nonzero result is the failure code, and sCmdID then carries the text that is printed.
-         erc = oMgr.RunNow(sCmd, sCmdID)
+         ' A nonzero result is the failure code, and sMessage then carries the text that is printed.
+         erc = oMgr.RunNow(sCmd, sMessage)
          If erc <> 0 Then
-            Console.WriteLine("Error: " & sCmdID)
+            Console.WriteLine("Error: " & sMessage)
             Environment.Exit(erc)
          Else
             Console.WriteLine("Complete")
