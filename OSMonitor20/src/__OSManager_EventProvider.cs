@@ -34,7 +34,7 @@ namespace OSMonitor20
 			// FindConnectionPoint fails if the container does not offer this interface. The
 			// exception leaves the connection point null, so the next add tries again.
 			m_ConnectionPointContainer.FindConnectionPoint(ref riid, out connectionPoint);
-			m_ConnectionPoint = (System.Runtime.InteropServices.ComTypes.IConnectionPoint)(object)connectionPoint;
+			m_ConnectionPoint = connectionPoint;
 			m_aEventSinkHelpers = new System.Collections.ArrayList();
 		}
 
@@ -55,14 +55,14 @@ namespace OSMonitor20
 				{
 					Init();
 				}
-				__OSManager_SinkHelper __OSManager_SinkHelper = new __OSManager_SinkHelper();
+				__OSManager_SinkHelper sinkHelper = new __OSManager_SinkHelper();
 				int pdwCookie = 0;
 				// Advise runs before the sink is stored. If Advise throws, the sink never reaches
 				// the list, and a later remove for this handler finds nothing.
-				m_ConnectionPoint.Advise(__OSManager_SinkHelper, out pdwCookie);
-				__OSManager_SinkHelper.m_dwCookie = pdwCookie;
-				__OSManager_SinkHelper.m_TaskCompleteDelegate = eventHandler;
-				m_aEventSinkHelpers.Add(__OSManager_SinkHelper);
+				m_ConnectionPoint.Advise(sinkHelper, out pdwCookie);
+				sinkHelper.m_dwCookie = pdwCookie;
+				sinkHelper.m_TaskCompleteDelegate = eventHandler;
+				m_aEventSinkHelpers.Add(sinkHelper);
 			}
 			finally
 			{
@@ -88,11 +88,11 @@ namespace OSMonitor20
 				int count = m_aEventSinkHelpers.Count;
 				for (int i = 0; i < count; i++)
 				{
-					__OSManager_SinkHelper __OSManager_SinkHelper = (__OSManager_SinkHelper)m_aEventSinkHelpers[i];
+					__OSManager_SinkHelper sinkHelper = (__OSManager_SinkHelper)m_aEventSinkHelpers[i];
 					// Each sink holds exactly one delegate, so sinks for other events have a null
 					// field here and are skipped. Matching uses delegate equality, so an equal
 					// delegate built later still finds the sink.
-					if (__OSManager_SinkHelper.m_TaskCompleteDelegate == null || !((Delegate)__OSManager_SinkHelper.m_TaskCompleteDelegate).Equals((object)eventHandler))
+					if (sinkHelper.m_TaskCompleteDelegate == null || !sinkHelper.m_TaskCompleteDelegate.Equals(eventHandler))
 					{
 						continue;
 					}
@@ -100,7 +100,7 @@ namespace OSMonitor20
 					// This must use the cookie that Advise returned for this sink. The sink has
 					// already left the list, so if Unadvise throws, the list and the connection
 					// point are no longer in step.
-					m_ConnectionPoint.Unadvise(__OSManager_SinkHelper.m_dwCookie);
+					m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
 					// The count was read before RemoveAt, so a value of 1 means the list is now
 					// empty. The connection point is then released, and both fields are set to
 					// null so the next add runs Init again.
@@ -108,7 +108,7 @@ namespace OSMonitor20
 					{
 						if (Marshal.IsComObject(m_ConnectionPoint))
 						{
-							Marshal.ReleaseComObject((object)m_ConnectionPoint);
+							Marshal.ReleaseComObject(m_ConnectionPoint);
 						}
 						m_ConnectionPoint = null;
 						m_aEventSinkHelpers = null;
@@ -136,12 +136,12 @@ namespace OSMonitor20
 				{
 					Init();
 				}
-				__OSManager_SinkHelper __OSManager_SinkHelper = new __OSManager_SinkHelper();
+				__OSManager_SinkHelper sinkHelper = new __OSManager_SinkHelper();
 				int pdwCookie = 0;
-				m_ConnectionPoint.Advise(__OSManager_SinkHelper, out pdwCookie);
-				__OSManager_SinkHelper.m_dwCookie = pdwCookie;
-				__OSManager_SinkHelper.m_TaskErrorDelegate = eventHandler;
-				m_aEventSinkHelpers.Add(__OSManager_SinkHelper);
+				m_ConnectionPoint.Advise(sinkHelper, out pdwCookie);
+				sinkHelper.m_dwCookie = pdwCookie;
+				sinkHelper.m_TaskErrorDelegate = eventHandler;
+				m_aEventSinkHelpers.Add(sinkHelper);
 			}
 			finally
 			{
@@ -164,18 +164,18 @@ namespace OSMonitor20
 				int count = m_aEventSinkHelpers.Count;
 				for (int i = 0; i < count; i++)
 				{
-					__OSManager_SinkHelper __OSManager_SinkHelper = (__OSManager_SinkHelper)m_aEventSinkHelpers[i];
-					if (__OSManager_SinkHelper.m_TaskErrorDelegate == null || !((Delegate)__OSManager_SinkHelper.m_TaskErrorDelegate).Equals((object)eventHandler))
+					__OSManager_SinkHelper sinkHelper = (__OSManager_SinkHelper)m_aEventSinkHelpers[i];
+					if (sinkHelper.m_TaskErrorDelegate == null || !sinkHelper.m_TaskErrorDelegate.Equals(eventHandler))
 					{
 						continue;
 					}
 					m_aEventSinkHelpers.RemoveAt(i);
-					m_ConnectionPoint.Unadvise(__OSManager_SinkHelper.m_dwCookie);
+					m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
 					if (count <= 1)
 					{
 						if (Marshal.IsComObject(m_ConnectionPoint))
 						{
-							Marshal.ReleaseComObject((object)m_ConnectionPoint);
+							Marshal.ReleaseComObject(m_ConnectionPoint);
 						}
 						m_ConnectionPoint = null;
 						m_aEventSinkHelpers = null;
@@ -201,12 +201,12 @@ namespace OSMonitor20
 				{
 					Init();
 				}
-				__OSManager_SinkHelper __OSManager_SinkHelper = new __OSManager_SinkHelper();
+				__OSManager_SinkHelper sinkHelper = new __OSManager_SinkHelper();
 				int pdwCookie = 0;
-				m_ConnectionPoint.Advise(__OSManager_SinkHelper, out pdwCookie);
-				__OSManager_SinkHelper.m_dwCookie = pdwCookie;
-				__OSManager_SinkHelper.m_ShutDownDelegate = eventHandler;
-				m_aEventSinkHelpers.Add(__OSManager_SinkHelper);
+				m_ConnectionPoint.Advise(sinkHelper, out pdwCookie);
+				sinkHelper.m_dwCookie = pdwCookie;
+				sinkHelper.m_ShutDownDelegate = eventHandler;
+				m_aEventSinkHelpers.Add(sinkHelper);
 			}
 			finally
 			{
@@ -229,18 +229,18 @@ namespace OSMonitor20
 				int count = m_aEventSinkHelpers.Count;
 				for (int i = 0; i < count; i++)
 				{
-					__OSManager_SinkHelper __OSManager_SinkHelper = (__OSManager_SinkHelper)m_aEventSinkHelpers[i];
-					if (__OSManager_SinkHelper.m_ShutDownDelegate == null || !((Delegate)__OSManager_SinkHelper.m_ShutDownDelegate).Equals((object)eventHandler))
+					__OSManager_SinkHelper sinkHelper = (__OSManager_SinkHelper)m_aEventSinkHelpers[i];
+					if (sinkHelper.m_ShutDownDelegate == null || !sinkHelper.m_ShutDownDelegate.Equals(eventHandler))
 					{
 						continue;
 					}
 					m_aEventSinkHelpers.RemoveAt(i);
-					m_ConnectionPoint.Unadvise(__OSManager_SinkHelper.m_dwCookie);
+					m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
 					if (count <= 1)
 					{
 						if (Marshal.IsComObject(m_ConnectionPoint))
 						{
-							Marshal.ReleaseComObject((object)m_ConnectionPoint);
+							Marshal.ReleaseComObject(m_ConnectionPoint);
 						}
 						m_ConnectionPoint = null;
 						m_aEventSinkHelpers = null;
@@ -266,12 +266,12 @@ namespace OSMonitor20
 				{
 					Init();
 				}
-				__OSManager_SinkHelper __OSManager_SinkHelper = new __OSManager_SinkHelper();
+				__OSManager_SinkHelper sinkHelper = new __OSManager_SinkHelper();
 				int pdwCookie = 0;
-				m_ConnectionPoint.Advise(__OSManager_SinkHelper, out pdwCookie);
-				__OSManager_SinkHelper.m_dwCookie = pdwCookie;
-				__OSManager_SinkHelper.m_StartupDelegate = eventHandler;
-				m_aEventSinkHelpers.Add(__OSManager_SinkHelper);
+				m_ConnectionPoint.Advise(sinkHelper, out pdwCookie);
+				sinkHelper.m_dwCookie = pdwCookie;
+				sinkHelper.m_StartupDelegate = eventHandler;
+				m_aEventSinkHelpers.Add(sinkHelper);
 			}
 			finally
 			{
@@ -294,18 +294,18 @@ namespace OSMonitor20
 				int count = m_aEventSinkHelpers.Count;
 				for (int i = 0; i < count; i++)
 				{
-					__OSManager_SinkHelper __OSManager_SinkHelper = (__OSManager_SinkHelper)m_aEventSinkHelpers[i];
-					if (__OSManager_SinkHelper.m_StartupDelegate == null || !((Delegate)__OSManager_SinkHelper.m_StartupDelegate).Equals((object)eventHandler))
+					__OSManager_SinkHelper sinkHelper = (__OSManager_SinkHelper)m_aEventSinkHelpers[i];
+					if (sinkHelper.m_StartupDelegate == null || !sinkHelper.m_StartupDelegate.Equals(eventHandler))
 					{
 						continue;
 					}
 					m_aEventSinkHelpers.RemoveAt(i);
-					m_ConnectionPoint.Unadvise(__OSManager_SinkHelper.m_dwCookie);
+					m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
 					if (count <= 1)
 					{
 						if (Marshal.IsComObject(m_ConnectionPoint))
 						{
-							Marshal.ReleaseComObject((object)m_ConnectionPoint);
+							Marshal.ReleaseComObject(m_ConnectionPoint);
 						}
 						m_ConnectionPoint = null;
 						m_aEventSinkHelpers = null;
@@ -331,12 +331,12 @@ namespace OSMonitor20
 				{
 					Init();
 				}
-				__OSManager_SinkHelper __OSManager_SinkHelper = new __OSManager_SinkHelper();
+				__OSManager_SinkHelper sinkHelper = new __OSManager_SinkHelper();
 				int pdwCookie = 0;
-				m_ConnectionPoint.Advise(__OSManager_SinkHelper, out pdwCookie);
-				__OSManager_SinkHelper.m_dwCookie = pdwCookie;
-				__OSManager_SinkHelper.m_PausedDelegate = eventHandler;
-				m_aEventSinkHelpers.Add(__OSManager_SinkHelper);
+				m_ConnectionPoint.Advise(sinkHelper, out pdwCookie);
+				sinkHelper.m_dwCookie = pdwCookie;
+				sinkHelper.m_PausedDelegate = eventHandler;
+				m_aEventSinkHelpers.Add(sinkHelper);
 			}
 			finally
 			{
@@ -359,18 +359,18 @@ namespace OSMonitor20
 				int count = m_aEventSinkHelpers.Count;
 				for (int i = 0; i < count; i++)
 				{
-					__OSManager_SinkHelper __OSManager_SinkHelper = (__OSManager_SinkHelper)m_aEventSinkHelpers[i];
-					if (__OSManager_SinkHelper.m_PausedDelegate == null || !((Delegate)__OSManager_SinkHelper.m_PausedDelegate).Equals((object)eventHandler))
+					__OSManager_SinkHelper sinkHelper = (__OSManager_SinkHelper)m_aEventSinkHelpers[i];
+					if (sinkHelper.m_PausedDelegate == null || !sinkHelper.m_PausedDelegate.Equals(eventHandler))
 					{
 						continue;
 					}
 					m_aEventSinkHelpers.RemoveAt(i);
-					m_ConnectionPoint.Unadvise(__OSManager_SinkHelper.m_dwCookie);
+					m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
 					if (count <= 1)
 					{
 						if (Marshal.IsComObject(m_ConnectionPoint))
 						{
-							Marshal.ReleaseComObject((object)m_ConnectionPoint);
+							Marshal.ReleaseComObject(m_ConnectionPoint);
 						}
 						m_ConnectionPoint = null;
 						m_aEventSinkHelpers = null;
@@ -396,12 +396,12 @@ namespace OSMonitor20
 				{
 					Init();
 				}
-				__OSManager_SinkHelper __OSManager_SinkHelper = new __OSManager_SinkHelper();
+				__OSManager_SinkHelper sinkHelper = new __OSManager_SinkHelper();
 				int pdwCookie = 0;
-				m_ConnectionPoint.Advise(__OSManager_SinkHelper, out pdwCookie);
-				__OSManager_SinkHelper.m_dwCookie = pdwCookie;
-				__OSManager_SinkHelper.m_ResumedDelegate = eventHandler;
-				m_aEventSinkHelpers.Add(__OSManager_SinkHelper);
+				m_ConnectionPoint.Advise(sinkHelper, out pdwCookie);
+				sinkHelper.m_dwCookie = pdwCookie;
+				sinkHelper.m_ResumedDelegate = eventHandler;
+				m_aEventSinkHelpers.Add(sinkHelper);
 			}
 			finally
 			{
@@ -424,18 +424,18 @@ namespace OSMonitor20
 				int count = m_aEventSinkHelpers.Count;
 				for (int i = 0; i < count; i++)
 				{
-					__OSManager_SinkHelper __OSManager_SinkHelper = (__OSManager_SinkHelper)m_aEventSinkHelpers[i];
-					if (__OSManager_SinkHelper.m_ResumedDelegate == null || !((Delegate)__OSManager_SinkHelper.m_ResumedDelegate).Equals((object)eventHandler))
+					__OSManager_SinkHelper sinkHelper = (__OSManager_SinkHelper)m_aEventSinkHelpers[i];
+					if (sinkHelper.m_ResumedDelegate == null || !sinkHelper.m_ResumedDelegate.Equals(eventHandler))
 					{
 						continue;
 					}
 					m_aEventSinkHelpers.RemoveAt(i);
-					m_ConnectionPoint.Unadvise(__OSManager_SinkHelper.m_dwCookie);
+					m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
 					if (count <= 1)
 					{
 						if (Marshal.IsComObject(m_ConnectionPoint))
 						{
-							Marshal.ReleaseComObject((object)m_ConnectionPoint);
+							Marshal.ReleaseComObject(m_ConnectionPoint);
 						}
 						m_ConnectionPoint = null;
 						m_aEventSinkHelpers = null;
@@ -461,12 +461,12 @@ namespace OSMonitor20
 				{
 					Init();
 				}
-				__OSManager_SinkHelper __OSManager_SinkHelper = new __OSManager_SinkHelper();
+				__OSManager_SinkHelper sinkHelper = new __OSManager_SinkHelper();
 				int pdwCookie = 0;
-				m_ConnectionPoint.Advise(__OSManager_SinkHelper, out pdwCookie);
-				__OSManager_SinkHelper.m_dwCookie = pdwCookie;
-				__OSManager_SinkHelper.m_RecordProcessedDelegate = eventHandler;
-				m_aEventSinkHelpers.Add(__OSManager_SinkHelper);
+				m_ConnectionPoint.Advise(sinkHelper, out pdwCookie);
+				sinkHelper.m_dwCookie = pdwCookie;
+				sinkHelper.m_RecordProcessedDelegate = eventHandler;
+				m_aEventSinkHelpers.Add(sinkHelper);
 			}
 			finally
 			{
@@ -489,18 +489,18 @@ namespace OSMonitor20
 				int count = m_aEventSinkHelpers.Count;
 				for (int i = 0; i < count; i++)
 				{
-					__OSManager_SinkHelper __OSManager_SinkHelper = (__OSManager_SinkHelper)m_aEventSinkHelpers[i];
-					if (__OSManager_SinkHelper.m_RecordProcessedDelegate == null || !((Delegate)__OSManager_SinkHelper.m_RecordProcessedDelegate).Equals((object)eventHandler))
+					__OSManager_SinkHelper sinkHelper = (__OSManager_SinkHelper)m_aEventSinkHelpers[i];
+					if (sinkHelper.m_RecordProcessedDelegate == null || !sinkHelper.m_RecordProcessedDelegate.Equals(eventHandler))
 					{
 						continue;
 					}
 					m_aEventSinkHelpers.RemoveAt(i);
-					m_ConnectionPoint.Unadvise(__OSManager_SinkHelper.m_dwCookie);
+					m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
 					if (count <= 1)
 					{
 						if (Marshal.IsComObject(m_ConnectionPoint))
 						{
-							Marshal.ReleaseComObject((object)m_ConnectionPoint);
+							Marshal.ReleaseComObject(m_ConnectionPoint);
 						}
 						m_ConnectionPoint = null;
 						m_aEventSinkHelpers = null;
@@ -526,12 +526,12 @@ namespace OSMonitor20
 				{
 					Init();
 				}
-				__OSManager_SinkHelper __OSManager_SinkHelper = new __OSManager_SinkHelper();
+				__OSManager_SinkHelper sinkHelper = new __OSManager_SinkHelper();
 				int pdwCookie = 0;
-				m_ConnectionPoint.Advise(__OSManager_SinkHelper, out pdwCookie);
-				__OSManager_SinkHelper.m_dwCookie = pdwCookie;
-				__OSManager_SinkHelper.m_TablePopulateDelegate = eventHandler;
-				m_aEventSinkHelpers.Add(__OSManager_SinkHelper);
+				m_ConnectionPoint.Advise(sinkHelper, out pdwCookie);
+				sinkHelper.m_dwCookie = pdwCookie;
+				sinkHelper.m_TablePopulateDelegate = eventHandler;
+				m_aEventSinkHelpers.Add(sinkHelper);
 			}
 			finally
 			{
@@ -554,18 +554,18 @@ namespace OSMonitor20
 				int count = m_aEventSinkHelpers.Count;
 				for (int i = 0; i < count; i++)
 				{
-					__OSManager_SinkHelper __OSManager_SinkHelper = (__OSManager_SinkHelper)m_aEventSinkHelpers[i];
-					if (__OSManager_SinkHelper.m_TablePopulateDelegate == null || !((Delegate)__OSManager_SinkHelper.m_TablePopulateDelegate).Equals((object)eventHandler))
+					__OSManager_SinkHelper sinkHelper = (__OSManager_SinkHelper)m_aEventSinkHelpers[i];
+					if (sinkHelper.m_TablePopulateDelegate == null || !sinkHelper.m_TablePopulateDelegate.Equals(eventHandler))
 					{
 						continue;
 					}
 					m_aEventSinkHelpers.RemoveAt(i);
-					m_ConnectionPoint.Unadvise(__OSManager_SinkHelper.m_dwCookie);
+					m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
 					if (count <= 1)
 					{
 						if (Marshal.IsComObject(m_ConnectionPoint))
 						{
-							Marshal.ReleaseComObject((object)m_ConnectionPoint);
+							Marshal.ReleaseComObject(m_ConnectionPoint);
 						}
 						m_ConnectionPoint = null;
 						m_aEventSinkHelpers = null;
@@ -591,12 +591,12 @@ namespace OSMonitor20
 				{
 					Init();
 				}
-				__OSManager_SinkHelper __OSManager_SinkHelper = new __OSManager_SinkHelper();
+				__OSManager_SinkHelper sinkHelper = new __OSManager_SinkHelper();
 				int pdwCookie = 0;
-				m_ConnectionPoint.Advise(__OSManager_SinkHelper, out pdwCookie);
-				__OSManager_SinkHelper.m_dwCookie = pdwCookie;
-				__OSManager_SinkHelper.m_StatusUpdateDelegate = eventHandler;
-				m_aEventSinkHelpers.Add(__OSManager_SinkHelper);
+				m_ConnectionPoint.Advise(sinkHelper, out pdwCookie);
+				sinkHelper.m_dwCookie = pdwCookie;
+				sinkHelper.m_StatusUpdateDelegate = eventHandler;
+				m_aEventSinkHelpers.Add(sinkHelper);
 			}
 			finally
 			{
@@ -619,18 +619,18 @@ namespace OSMonitor20
 				int count = m_aEventSinkHelpers.Count;
 				for (int i = 0; i < count; i++)
 				{
-					__OSManager_SinkHelper __OSManager_SinkHelper = (__OSManager_SinkHelper)m_aEventSinkHelpers[i];
-					if (__OSManager_SinkHelper.m_StatusUpdateDelegate == null || !((Delegate)__OSManager_SinkHelper.m_StatusUpdateDelegate).Equals((object)eventHandler))
+					__OSManager_SinkHelper sinkHelper = (__OSManager_SinkHelper)m_aEventSinkHelpers[i];
+					if (sinkHelper.m_StatusUpdateDelegate == null || !sinkHelper.m_StatusUpdateDelegate.Equals(eventHandler))
 					{
 						continue;
 					}
 					m_aEventSinkHelpers.RemoveAt(i);
-					m_ConnectionPoint.Unadvise(__OSManager_SinkHelper.m_dwCookie);
+					m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
 					if (count <= 1)
 					{
 						if (Marshal.IsComObject(m_ConnectionPoint))
 						{
-							Marshal.ReleaseComObject((object)m_ConnectionPoint);
+							Marshal.ReleaseComObject(m_ConnectionPoint);
 						}
 						m_ConnectionPoint = null;
 						m_aEventSinkHelpers = null;

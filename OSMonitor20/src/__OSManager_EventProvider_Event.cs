@@ -71,13 +71,13 @@ namespace OSMonitor20
 				{
 					return;
 				}
-				foreach (__OSManager_SinkHelper __OSManager_SinkHelper in m_aEventSinkHelpers)
+				foreach (__OSManager_SinkHelper sinkHelper in m_aEventSinkHelpers)
 				{
-					m_ConnectionPoint.Unadvise(__OSManager_SinkHelper.m_dwCookie);
+					m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
 				}
 				if (Marshal.IsComObject(m_ConnectionPoint))
 				{
-					Marshal.ReleaseComObject((object)m_ConnectionPoint);
+					Marshal.ReleaseComObject(m_ConnectionPoint);
 				}
 				m_ConnectionPoint = null;
 				m_aEventSinkHelpers = null;
