@@ -24,13 +24,7 @@ namespace OSMonitor20
 		private void Init()
 		{
 			System.Runtime.InteropServices.ComTypes.IConnectionPoint connectionPoint = null;
-			// The event interface id as 16 raw bytes. Guid(byte[]) accepts exactly 16 bytes.
-			byte[] b = new byte[16]
-			{
-				12, 51, 144, 78, 117, 76, 176, 69, 140, 5,
-				203, 143, 184, 234, 122, 114
-			};
-			Guid riid = new Guid(b);
+			Guid riid = typeof(__OSManager).GUID;
 			// FindConnectionPoint fails if the container does not offer this interface. The
 			// exception leaves the connection point null, so the next add tries again.
 			m_ConnectionPointContainer.FindConnectionPoint(ref riid, out connectionPoint);
