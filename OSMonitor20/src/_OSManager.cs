@@ -8,7 +8,7 @@ namespace OSMonitor20 {
     /// _OSManager Interface
     /// </summary>
     [Guid("1D718012-B83C-4784-84F9-7EB82D68CA3F")]
-    [TypeLibType(((short)(4304)))]
+    [TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDual | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable)]
     [ComImport()]
     public interface _OSManager {
 

@@ -8,7 +8,7 @@ namespace OSMonitor20 {
     /// _SharedData Interface
     /// </summary>
     [Guid("2828E973-1C2B-4526-9786-BDCCC1C0654A")]
-    [TypeLibType(((short)(4304)))]
+    [TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDual | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable)]
     [ComImport()]
     public interface _SharedData {
 

@@ -8,8 +8,8 @@ namespace OSMonitor20 {
     /// __OSManager Interface
     /// </summary>
     [Guid("4E90330C-4C75-45B0-8C05-CB8FB8EA7A72")]
-    [TypeLibType(((short)(4240)))]
-    [InterfaceType(((short)(2)))]
+    [TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable)]
+    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     [ComImport()]
     public interface __OSManager {
         
@@ -130,7 +130,7 @@ namespace OSMonitor20 {
     /// their handlers to __OSManager_EventProvider, which advises a sink for each.
     /// </summary>
     [ComEventInterface(typeof(__OSManager), typeof(__OSManager_EventProvider))]
-    [TypeLibType(((short)(16)))]
+    [TypeLibType(TypeLibTypeFlags.FHidden)]
     [ComVisible(false)]
     public interface __OSManager_Event {
 

@@ -8,7 +8,7 @@ namespace OSMonitor20 {
     /// _clsIPC Interface
     /// </summary>
     [Guid("5E0CBA3C-DD3C-4900-8C2E-5BDA784573C7")]
-    [TypeLibType(((short)(4304)))]
+    [TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDual | TypeLibTypeFlags.FNonExtensible | TypeLibTypeFlags.FDispatchable)]
     [ComImport()]
     public interface _clsIPC {
 
@@ -87,10 +87,10 @@ namespace OSMonitor20 {
     /// <summary>
     /// clsIPC Class
     /// </summary>
-    [ClassInterface(((short)(0)))]
+    [ClassInterface(ClassInterfaceType.None)]
     [Guid("9DE950DF-3F23-489F-871F-05165F08ABF7")]
     [ComImport()]
-    [TypeLibType(((short)(2)))]
+    [TypeLibType(TypeLibTypeFlags.FCanCreate)]
     public class clsIPCClass : _clsIPC, clsIPC {
 
         /// <summary>
